@@ -1,5 +1,3 @@
-Imports AspNetMaker9_Travel_System_Centralized
-
 Namespace ASP
 <System.Runtime.CompilerServices.CompilerGlobalScope()>
 Public Class masterpage
@@ -12,7 +10,7 @@ Public Class masterpage
         Me.ContentPlaceHolders.Add("content")
         Dim parserAccessor As System.Web.UI.IParserAccessor = __ctrl
         Dim head As String = "<!DOCTYPE html>" & vbCrLf & "<html>" & vbCrLf & "<head>" & vbCrLf & "<meta http-equiv=""Content-Type"" content=""text/html; charset=utf-8"" />" & vbCrLf & "<title>Admin</title>" & vbCrLf
-        If ew_Empty(Context.Request.QueryString("export")) Then head &= "<script type=""text/javascript"" src=""ew.js""></script>" & vbCrLf
+        If Context.Request.QueryString("export") = "" Then head &= "<script type=""text/javascript"" src=""ew.js""></script>" & vbCrLf
         parserAccessor.AddParsedSubObject(New System.Web.UI.LiteralControl(head & "</head>" & vbCrLf & "<body>" & vbCrLf))
         Dim content As New System.Web.UI.WebControls.ContentPlaceHolder()
         content.ID = "Content"
