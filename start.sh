@@ -16,5 +16,5 @@ mariadb < db/schema.sql
 fastcgi-mono-server4 /applications=/:"$PWD/src" /socket=tcp:127.0.0.1:9000 > run/fastcgi.log 2>&1 &
 echo $! > run/fastcgi.pid
 nginx -p "$PWD/" -c nginx.conf -e run/nginx-error.log
-for i in $(seq 60); do curl -s -o /dev/null http://127.0.0.1:8080/admin/ew.js && break; sleep 1; done
+for i in $(seq 60); do curl -sf -o /dev/null http://127.0.0.1:8080/admin/ew.js && break; sleep 1; done
 echo "http://127.0.0.1:8080/admin/ClientCompanylist.aspx"
