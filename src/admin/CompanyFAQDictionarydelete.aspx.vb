@@ -37,13 +37,11 @@ Public Class CompanyFAQDictionarydelete
     Public Class cCompanyFAQDictionary_delete
         Inherits cPageObject
 
-        Private CompanyFAQDictionary As cCompanyFAQDictionary
         ' The keys of the chosen rows, each {CompanyFAQID, LanguageID}.
         Public RecKeys As New List(Of String())
 
         Public Sub New(ByVal page As CompanyFAQDictionarydelete)
             MyBase.New(page, page.CompanyFAQDictionary)
-            CompanyFAQDictionary = page.CompanyFAQDictionary
         End Sub
 
         ' Reads the keys, posted or in the query string, each "CompanyFAQID,LanguageID"; a key of
@@ -59,7 +57,7 @@ Public Class CompanyFAQDictionarydelete
             End If
             If Request.Form("a_delete") = "D" AndAlso DeleteRows() Then
                 ParentPage.Session(EW_SESSION_MESSAGE) = ParentPage.Language.Phrase("DeleteSuccess")
-                Page_Terminate(CompanyFAQDictionary.ReturnUrl)
+                Page_Terminate(Table.ReturnUrl)
             End If
         End Sub
 
